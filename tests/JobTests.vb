@@ -211,13 +211,10 @@ Public Class JobTests
 
         f.txtTime.Text = "00:10:00"
         f.runButton.PerformClick()
-        Dim untick As New ItemCheckEventArgs(logo.Index, CheckState.Unchecked, CheckState.Checked)
-        CallPrivate(f.lvWindow, "OnItemCheck", untick)
-        Assert.Equal(CheckState.Checked, untick.NewValue)
-        untick = New ItemCheckEventArgs(proc.Index, CheckState.Unchecked, CheckState.Checked)
-        CallPrivate(f.lvProcess, "OnItemCheck", untick)
-        Assert.Equal(CheckState.Checked, untick.NewValue)
+        logo.Checked = False
+        proc.Checked = False
         logo.Selected = True
+        Assert.True(logo.Checked And proc.Checked)
         Assert.Empty(f.lvWindow.SelectedItems)
         Assert.Equal("1 Process(es) and 1 Window(s) Selected  System: Log Off", f.Label1.Text)
         f.runButton.PerformClick()
