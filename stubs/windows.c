@@ -3,7 +3,8 @@
  *
  * Windows is this program's host and is not rebuilt here. This file plays its part on the X
  * display that Mono's Windows Forms already uses, so that the program's own code runs and does
- * real work there: window handles are X window ids, posted messages are the ClientMessage that
+ * real work there: window handles are X window ids (the application's own window, where a window
+ * manager has framed it, stands for the top-level window), posted messages are the ClientMessage that
  * Mono's Windows Forms turns into a message for the form, and the system actions are only
  * reported on standard error, never carried out. It is built as libuser32.so; libkernel32.so and
  * libadvapi32.so hold no code and link to it, so that the three share one state.
@@ -75,14 +76,60 @@ static int attributes(Window w, XWindowAttributes *a)
     return w != 0 && display() != NULL && XGetWindowAttributes(dpy, w, a);
 }
 
-/* The children of w from the bottom of the stack to the top, and their count. */
+/* The children of w from the bottom of the stack to the top, their count and w's parent. */
 static Window *children(Window w, Window *parent, unsigned int *count)
 {
     Window root, *list = NULL;
+    *parent = 0;
     *count = 0;
     if (!XQueryTree(dpy, w, &root, parent, &list, count))
         *count = 0;
     return list;
+}
+
+/* The window inside w (w itself included) that carries WM_STATE, or 0. */
+static Window client_in(Window w, int depth)
+{
+    Atom type = None;
+    int format;
+    unsigned long items, after;
+    unsigned char *data = NULL;
+    Window parent, *list, found = 0;
+    unsigned int count, i;
+    if (XGetWindowProperty(dpy, w, XInternAtom(dpy, "WM_STATE", False), 0, 0, False, AnyPropertyType,
+                           &type, &format, &items, &after, &data) == Success && data)
+        XFree(data);
+    if (type != None || depth == 0)
+        return type != None ? w : 0;
+    list = children(w, &parent, &count);
+    for (i = 0; i < count && found == 0; i++)
+        found = client_in(list[i], depth - 1);
+    if (list)
+        XFree(list);
+    return found;
+}
+
+/* Windows' top-level window for a child of the root window: where a window manager has framed an
+ * application's window, the application's window inside the frame, else the child itself. */
+static Window top_level(Window root_child)
+{
+    Window client = client_in(root_child, 4);
+    return client ? client : root_child;
+}
+
+/* The child of the root window that holds w, or 0. */
+static Window root_child_of(Window w)
+{
+    Window parent, *list;
+    unsigned int count;
+    for (;;) {
+        list = children(w, &parent, &count);
+        if (list)
+            XFree(list);
+        if (parent == 0 || parent == DefaultRootWindow(dpy))
+            return parent ? w : 0;
+        w = parent;
+    }
 }
 
 int RegisterWindowMessageA(const char *name)
@@ -169,10 +216,10 @@ int GetTopWindow(int hWnd)
     Window parent, *list, top = 0;
     unsigned int count;
     pthread_mutex_lock(&lock);
-    if (display() != NULL) {
-        list = children(hWnd ? (Window)hWnd : DefaultRootWindow(dpy), &parent, &count);
+    if (hWnd == 0 && display() != NULL) {
+        list = children(DefaultRootWindow(dpy), &parent, &count);
         if (count > 0)
-            top = list[count - 1];
+            top = top_level(list[count - 1]);
         if (list)
             XFree(list);
     }
@@ -182,35 +229,30 @@ int GetTopWindow(int hWnd)
 
 int GetWindow(int hWnd, int wCmd)
 {
-    Window parent, *list, next = 0;
+    Window parent, *list, below = 0, child;
     unsigned int count, i;
     pthread_mutex_lock(&lock);
-    if (hWnd != 0 && wCmd == GW_HWNDNEXT && display() != NULL) {
-        list = children((Window)hWnd, &parent, &count);
-        if (list)
-            XFree(list);
-        list = parent ? children(parent, &parent, &count) : NULL;
+    if (hWnd != 0 && wCmd == GW_HWNDNEXT && display() != NULL && (child = root_child_of(hWnd)) != 0) {
+        list = children(DefaultRootWindow(dpy), &parent, &count);
         for (i = 1; i < count; i++)
-            if (list[i] == (Window)hWnd)
-                next = list[i - 1];
+            if (list[i] == child)
+                below = top_level(list[i - 1]);
         if (list)
             XFree(list);
     }
     pthread_mutex_unlock(&lock);
-    return (int)next;
+    return (int)below;
 }
 
 int GetParent(int hWnd)
 {
-    Window parent = 0, *list;
+    Window parent = 0, *list, child;
     unsigned int count;
     pthread_mutex_lock(&lock);
-    if (hWnd != 0 && display() != NULL) {
+    if (hWnd != 0 && display() != NULL && (child = root_child_of(hWnd)) != 0 && top_level(child) != (Window)hWnd) {
         list = children((Window)hWnd, &parent, &count);
         if (list)
             XFree(list);
-        if (parent == DefaultRootWindow(dpy))
-            parent = 0;
     }
     pthread_mutex_unlock(&lock);
     return (int)parent;
