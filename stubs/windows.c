@@ -151,12 +151,13 @@ static void post_to_hooks(int event)
 {
     XEvent ev;
     int i, message = RegisterWindowMessageA("SHELLHOOK");
+    Atom post = XInternAtom(watch_dpy, "_SWF_PostMessageAtom", False);
     pthread_mutex_lock(&lock);
     for (i = 0; i < hook_count; i++) {
         memset(&ev, 0, sizeof ev);
         ev.xclient.type = ClientMessage;
         ev.xclient.window = (Window)hook_windows[i];
-        ev.xclient.message_type = XInternAtom(watch_dpy, "_SWF_PostMessageAtom", False);
+        ev.xclient.message_type = post;
         ev.xclient.format = 32;
         ev.xclient.data.l[0] = (long)hook_windows[i];
         ev.xclient.data.l[1] = message;
