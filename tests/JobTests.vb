@@ -295,6 +295,7 @@ Public Class JobTests
         Assert.False(f.Timer1.Enabled)
         f.miQuit.PerformClick()
         Assert.True(f.IsDisposed)
+        Assert.False(f.NotifyIcon1.Visible)
     End Sub
 
     <Fact>
