@@ -76,6 +76,11 @@ Public Class JobTests
         f.chkKillProcess.Checked = True
         WaitForItem(f, f.lvWindow, 1, "xlogo").Checked = True
         WaitForItem(f, f.lvProcess, 1, target.Id.ToString).Checked = True
+        ' A ticked process that exits during the countdown is passed over.
+        Dim gone As Process = StartTarget()
+        WaitForItem(f, f.lvProcess, 1, gone.Id.ToString).Checked = True
+        gone.Kill()
+        gone.WaitForExit()
         f.txtTime.Text = "1"
         f.runButton.PerformClick()
 
