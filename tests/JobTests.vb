@@ -24,8 +24,17 @@ Public Class JobTests
         f.txtTime.Text = "75:00"
         Assert.Equal("Parse Error", AnswerDialog(Sub() LeaveTimeBox(f)))
         Assert.Equal("75:00", f.txtTime.Text)
+        f.txtTime.Text = "abc"
+        Try
+            For Each spin As ScrollBar In {f.scrollHour, f.scrollMin, f.scrollSec}
+                CallPrivate(spin, "OnScroll", New ScrollEventArgs(ScrollEventType.SmallDecrement, 0))
+                Assert.Equal("abc", f.txtTime.Text)
+            Next
+        Finally
+            ' A bad time left in the box would bring Parse Error when the form closes.
+            f.txtTime.Text = "00:00:00"
+        End Try
 
-        f.txtTime.Text = "00:00:00"
         Dim steps = {Tuple.Create(f.scrollHour, ScrollEventType.SmallDecrement, "01:00:00"),
                      Tuple.Create(f.scrollMin, ScrollEventType.SmallDecrement, "01:01:00"),
                      Tuple.Create(f.scrollSec, ScrollEventType.SmallDecrement, "01:01:01"),
