@@ -67,10 +67,12 @@ Friend Class frmAbout
 
         'Load picture
         myStream = oAsm.GetManifestResourceStream(appname & ".19daysun.jpg")
-        ' A missing resource gives Nothing, and the picture box is then left empty.
+        ' A missing resource gives Nothing, and the picture box is then left empty. A bitmap reads
+        ' its stream while it is drawn, so the box gets a copy that outlives the closed stream.
         If Not myStream Is Nothing Then
             Dim mybitmap As New Drawing.Bitmap(myStream)
-            Me.sunbox.Image = mybitmap
+            Me.sunbox.Image = New Drawing.Bitmap(mybitmap)
+            mybitmap.Dispose()
             myStream.Close()
         End If
 
@@ -79,6 +81,7 @@ Friend Class frmAbout
         ' Without the resource, the box keeps its designer text.
         If Not historyStream Is Nothing Then
             Me.rtfHistory.LoadFile(historyStream, RichTextBoxStreamType.RichText)
+            historyStream.Close()
         End If
     End Sub
 
