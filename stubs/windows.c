@@ -407,6 +407,12 @@ int GetCurrentProcess(void)
     return -1;
 }
 
+/* The token that OpenProcessToken hands out holds nothing, so closing it always succeeds. */
+int CloseHandle(int hObject)
+{
+    return 1;
+}
+
 int OpenProcessToken(int ProcessHandle, int DesiredAccess, int *TokenHandle)
 {
     *TokenHandle = TOKEN_HANDLE;
