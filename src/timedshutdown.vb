@@ -24,7 +24,6 @@ Public Class ListViewBooleanComparer
 
     ' Compare the items.
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
-        Dim Checkbox As Boolean = True
         ' Get the integer values.
         Dim item_1 As ListViewItem = DirectCast(x, ListViewItem)
         Dim first_int As Integer
@@ -32,7 +31,7 @@ Public Class ListViewBooleanComparer
             first_int = 0
         Else
             first_int = 0
-            If item_1.Checked = Checkbox Then
+            If item_1.Checked Then
                 first_int = 1
             End If
         End If
@@ -43,7 +42,7 @@ Public Class ListViewBooleanComparer
             second_int = 0
         Else
             second_int = 0
-            If item_2.Checked = Checkbox Then
+            If item_2.Checked Then
                 second_int = 1
             End If
 
