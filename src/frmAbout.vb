@@ -62,7 +62,7 @@ Friend Class frmAbout
         ' executing assembly's name.
         Dim oAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly
         'the string appname tries to generalize the names 
-        Dim appname As String = oAsm.GetName.Name.ToString
+        Dim appname As String = oAsm.GetName.Name
         Dim myStream As System.IO.Stream
 
         'Load picture
