@@ -89,7 +89,7 @@ Friend Class frmAbout
         System.Diagnostics.Process.Start("http://brineza.com")
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butShowHistory.Click
+    Private Sub butShowHistory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butShowHistory.Click
 
         If Me.rtfHistory.Visible = False Then
             rtfHistory.Visible = True
