@@ -116,23 +116,23 @@ Public Class ListViewIntegerComparer
 
         ' Get the integer values.
         Dim item_1 As ListViewItem = DirectCast(x, ListViewItem)
-        Dim I_1 As String
+        Dim text_1 As String
         If item_1.SubItems.Count <= m_ColumnNumber Then
                         
-            I_1 = ""
+            text_1 = ""
         Else
 
-            I_1 = item_1.SubItems(m_ColumnNumber).Text
+            text_1 = item_1.SubItems(m_ColumnNumber).Text
         End If
 
 
         Dim item_2 As ListViewItem = DirectCast(y, ListViewItem)
-        Dim I_2 As String
+        Dim text_2 As String
         If item_2.SubItems.Count <= m_ColumnNumber Then
-            I_2 = ""
+            text_2 = ""
 
         Else
-        I_2 = item_2.SubItems(m_ColumnNumber).Text
+        text_2 = item_2.SubItems(m_ColumnNumber).Text
 
         End If
 
@@ -140,9 +140,9 @@ Public Class ListViewIntegerComparer
         If m_SortOrder = SortOrder.Ascending Then
             ' Text is parsed as Integer, so "10" sorts after "9", unlike with the string comparer.
             ' Integer.Parse throws on text that is not a number.
-            Return intCompare(integer.Parse(I_1), integer.Parse(I_2))
+            Return intCompare(integer.Parse(text_1), integer.Parse(text_2))
         Else
-            Return intCompare(integer.Parse(I_2), integer.Parse(I_1))
+            Return intCompare(integer.Parse(text_2), integer.Parse(text_1))
 
         End If
     End Function
@@ -186,23 +186,23 @@ Friend Class ListViewStringComparer
 
         ' Get the text values.
         Dim item_1 As ListViewItem = DirectCast(x, ListViewItem)
-        Dim I_1 As String
+        Dim text_1 As String
         If item_1.SubItems.Count <= m_ColumnNumber Then
 
-            I_1 = ""
+            text_1 = ""
         Else
 
-            I_1 = item_1.SubItems(m_ColumnNumber).Text
+            text_1 = item_1.SubItems(m_ColumnNumber).Text
         End If
 
 
         Dim item_2 As ListViewItem = DirectCast(y, ListViewItem)
-        Dim I_2 As String
+        Dim text_2 As String
         If item_2.SubItems.Count <= m_ColumnNumber Then
-            I_2 = ""
+            text_2 = ""
 
         Else
-            I_2 = item_2.SubItems(m_ColumnNumber).Text
+            text_2 = item_2.SubItems(m_ColumnNumber).Text
 
         End If
 
@@ -210,9 +210,9 @@ Friend Class ListViewStringComparer
         If m_SortOrder = SortOrder.Ascending Then
             ' String.Compare is culture-sensitive and case-sensitive. Descending swaps the
             ' arguments rather than negating the result.
-            Return String.Compare(I_1, I_2)
+            Return String.Compare(text_1, text_2)
         Else
-            Return String.Compare(I_2, I_1)
+            Return String.Compare(text_2, text_1)
         End If
     End Function
 
