@@ -7,7 +7,7 @@ Partial Class Form1
     Friend WithEvents miQuit As System.Windows.Forms.MenuItem
     Friend WithEvents windowCheck As System.Windows.Forms.ColumnHeader
     Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
-    Friend WithEvents About As System.Windows.Forms.MenuItem
+    Friend WithEvents menuHelp As System.Windows.Forms.MenuItem
     Friend WithEvents menuMinimizeTray As System.Windows.Forms.MenuItem
     Friend WithEvents menuOption As System.Windows.Forms.MenuItem
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
@@ -50,8 +50,8 @@ Partial Class Form1
     Friend WithEvents Applications As System.Windows.Forms.TabPage
     Friend WithEvents lvProcess As System.Windows.Forms.ListView
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents menuCommandLine As System.Windows.Forms.MenuItem
+    Friend WithEvents menuAbout As System.Windows.Forms.MenuItem
     Friend WithEvents chkKillProcess As System.Windows.Forms.CheckBox
 
     'Form overrides dispose to clean up the component list.
@@ -116,9 +116,9 @@ Partial Class Form1
         Me.MainMenu1 = New System.Windows.Forms.MainMenu()
         Me.menuOption = New System.Windows.Forms.MenuItem()
         Me.menuMinimizeTray = New System.Windows.Forms.MenuItem()
-        Me.About = New System.Windows.Forms.MenuItem()
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem()
+        Me.menuHelp = New System.Windows.Forms.MenuItem()
+        Me.menuAbout = New System.Windows.Forms.MenuItem()
+        Me.menuCommandLine = New System.Windows.Forms.MenuItem()
         Me.NotifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.cmNotify = New System.Windows.Forms.ContextMenu()
         Me.muStartStop = New System.Windows.Forms.MenuItem()
@@ -464,7 +464,7 @@ Partial Class Form1
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuOption, Me.About})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuOption, Me.menuHelp})
         '
         'menuOption
         '
@@ -477,21 +477,21 @@ Partial Class Form1
         Me.menuMinimizeTray.Index = 0
         Me.menuMinimizeTray.Text = "Minimize to Tray"
         '
-        'About
+        'menuHelp
         '
-        Me.About.Index = 1
-        Me.About.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem1, Me.MenuItem2})
-        Me.About.Text = "Help"
+        Me.menuHelp.Index = 1
+        Me.menuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuAbout, Me.menuCommandLine})
+        Me.menuHelp.Text = "Help"
         '
-        'MenuItem1
+        'menuAbout
         '
-        Me.MenuItem1.Index = 0
-        Me.MenuItem1.Text = "About"
+        Me.menuAbout.Index = 0
+        Me.menuAbout.Text = "About"
         '
-        'MenuItem2
+        'menuCommandLine
         '
-        Me.MenuItem2.Index = 1
-        Me.MenuItem2.Text = "Command Line Info"
+        Me.menuCommandLine.Index = 1
+        Me.menuCommandLine.Text = "Command Line Info"
         '
         'NotifyIcon1
         '

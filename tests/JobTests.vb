@@ -255,7 +255,7 @@ Public Class JobTests
         Dim f As Form1 = OpenForm1()
         Dim seen As New List(Of String)
         Dim heights As New List(Of Integer)
-        Dim title As String = AnswerDialog(Sub() f.MenuItem1.PerformClick(),
+        Dim title As String = AnswerDialog(Sub() f.menuAbout.PerformClick(),
                                            Sub(d)
                                                Dim about As frmAbout = CType(d, frmAbout)
                                                seen.AddRange({about.lblTitle.Text, about.lblVersion.Text, about.lblDescription.Text})
@@ -282,7 +282,7 @@ Public Class JobTests
     Public Sub CommandLineInfo_ShowsTheOptionsHelp()
         Dim f As Form1 = OpenForm1()
         Dim help As String = Nothing
-        Assert.Equal("Command Line Info", AnswerDialog(Sub() f.MenuItem2.PerformClick(), Sub(d) help = CType(d, frmCommandLine).TextBox1.Text))
+        Assert.Equal("Command Line Info", AnswerDialog(Sub() f.menuCommandLine.PerformClick(), Sub(d) help = CType(d, frmCommandLine).TextBox1.Text))
         Assert.StartsWith("timedshutdown.exe [-time <time>]", help)
         Assert.Contains("-proc <procname>", help)
     End Sub
